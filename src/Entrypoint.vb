@@ -15,7 +15,7 @@ Public Class Entrypoint
     Private Const STR_Entrypoint As String = "Entrypoint"
 
 
-    Private Sub TELTANORUnhandledExceptionHandler(sender As System.Object, e As System.UnhandledExceptionEventArgs)
+    Private Shared Sub TELTANORUnhandledExceptionHandler(sender As System.Object, e As System.UnhandledExceptionEventArgs)
         Try
 
             Dim strException As String
@@ -64,7 +64,7 @@ Public Class Entrypoint
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub TELTANORThreadExceptionHandler(sender As System.Object, e As System.Threading.ThreadExceptionEventArgs)
+    Private Shared Sub TELTANORThreadExceptionHandler(sender As System.Object, e As System.Threading.ThreadExceptionEventArgs)
         ' Same steps as the unhandled handler; answering No to closing returns, and the message
         ' loop carries on.
         Try
@@ -110,10 +110,10 @@ Public Class Entrypoint
     <STAThread()> _
     Public Shared Sub Main(ByVal cmdArgs() As String)
         '   Assign our exception handlers
-        AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf TELTANORExceptionManager.TELTANORUnhandledApplicationExceptionHandler
+        AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf TELTANORUnhandledExceptionHandler
         ' Both handlers are attached before any form exists or Application.Run starts, so startup
         ' errors are caught too.
-        AddHandler Application.ThreadException, AddressOf TELTANORExceptionManager.TELTANORThreadExceptionHandler
+        AddHandler Application.ThreadException, AddressOf TELTANORThreadExceptionHandler
         '   *********************************************************
 
         Dim str As String

@@ -231,21 +231,21 @@ Public Class frmUploadChgDesc
             ' in place.
             Select Case _AppId
 
-                Case WCFServices.Services.IAttachService.AttachmentAppID.GLDSYS
+                Case WCFServices.Services.IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentGLDSYSDistRecordName(_District, _Year), "TELTANOR/OASIS")
 
-                Case WCFServices.Services.IAttachService.AttachmentAppID.GLDASY
+                Case WCFServices.Services.IAttachService.AttachmentAppID.VendorAttachmentLookup
                     ' Uses the user's current year rather than the year passed to the constructor.
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentGLDSYSDistRecordName(_District, TELTANORClass.UserYear), "TELTANOR/OASIS")
 
-                Case WCFServices.Services.IAttachService.AttachmentAppID.PERPAYPMT
+                Case WCFServices.Services.IAttachService.AttachmentAppID.FixedAssetsAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
 
-                Case WCFServices.Services.IAttachService.AttachmentAppID.PERPAYPAY
+                Case WCFServices.Services.IAttachService.AttachmentAppID.VehicleAttachmentLookup
 
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
 
-                Case WCFServices.Services.IAttachService.AttachmentAppID.PERPAYSEQ
+                Case WCFServices.Services.IAttachService.AttachmentAppID.WorkorderAttachmentLookup
 
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
             End Select

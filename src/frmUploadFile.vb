@@ -255,27 +255,27 @@ Public Class frmUploadFile
             holdDataTable.Columns.Add("Description", Type.GetType("System.String"))
             ' Requisition gets only the type that matches _DocType, and Vendor gets three with
             ' Contract selected. For any other application ID the list stays empty.
-            If _AppId = IAttachService.AttachmentAppID.Requisition Then
-                If _DocType = IAttachService.AttachmentDocType.Requisition Then
+            If _AppId = IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup Then
+                If _DocType = IAttachService.AttachmentDocType.GLDSYearRequisition Then
                     newRow = holdDataTable.NewRow()
                     newRow("Value") = "REQ"
                     newRow("Description") = "REQ    - Requisition"
                     holdDataTable.Rows.Add(newRow)
                 End If
-                If _DocType = IAttachService.AttachmentDocType.PurchaseOrd Then
+                If _DocType = IAttachService.AttachmentDocType.GLDSYearPurchaseOrder Then
                     newRow = holdDataTable.NewRow()
                     newRow("Value") = "PO"
                     newRow("Description") = "PO     - Purchase Order"
                     holdDataTable.Rows.Add(newRow)
                 End If
-                If _DocType = IAttachService.AttachmentDocType.Payment Then
+                If _DocType = IAttachService.AttachmentDocType.GLDSYearPaymentMemo Then
                     newRow = holdDataTable.NewRow()
                     newRow("Value") = "PM"
                     newRow("Description") = "PM     - Payment"
                     holdDataTable.Rows.Add(newRow)
                 End If
             End If
-            If _AppId = IAttachService.AttachmentAppID.Vendor Then
+            If _AppId = IAttachService.AttachmentAppID.VendorAttachmentLookup Then
 
                 newRow = holdDataTable.NewRow()
                 newRow("Value") = "CNTRCT"
@@ -304,18 +304,18 @@ Public Class frmUploadFile
             cboDocType.DataSource = holdDataTable
             cboDocType.DisplayMember = "Description"
             cboDocType.ValueMember = "Value"
-            If _AppId = IAttachService.AttachmentAppID.Requisition Then
-                If _DocType = IAttachService.AttachmentDocType.Requisition Then
+            If _AppId = IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup Then
+                If _DocType = IAttachService.AttachmentDocType.GLDSYearRequisition Then
                     cboDocType.SelectedValue = "REQ"
                 End If
-                If _DocType = IAttachService.AttachmentDocType.PurchaseOrd Then
+                If _DocType = IAttachService.AttachmentDocType.GLDSYearPurchaseOrder Then
                     cboDocType.SelectedValue = "PO"
                 End If
-                If _DocType = IAttachService.AttachmentDocType.Payment Then
+                If _DocType = IAttachService.AttachmentDocType.GLDSYearPaymentMemo Then
                     cboDocType.SelectedValue = "PM"
                 End If
             End If
-            If _AppId = IAttachService.AttachmentAppID.Vendor Then
+            If _AppId = IAttachService.AttachmentAppID.VendorAttachmentLookup Then
                 cboDocType.SelectedValue = "CNTRCT"
             End If
         Catch ex As Exception
@@ -356,15 +356,15 @@ Public Class frmUploadFile
                 ' Maps the application to the code sent to the service; any other application ID
                 ' leaves AppID unset.
                 Select Case _AppId
-                    Case IAttachService.AttachmentAppID.Requisition
+                    Case IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup
                         .AppID = "APY"
-                    Case IAttachService.AttachmentAppID.Payroll
+                    Case IAttachService.AttachmentAppID.FixedAssetsAttachmentLookup
                         .AppID = "PAY"
-                    Case IAttachService.AttachmentAppID.Personnel
+                    Case IAttachService.AttachmentAppID.VehicleAttachmentLookup
                         .AppID = "PER"
-                    Case IAttachService.AttachmentAppID.Purchasing
+                    Case IAttachService.AttachmentAppID.WorkorderAttachmentLookup
                         .AppID = "RET"
-                    Case IAttachService.AttachmentAppID.Vendor
+                    Case IAttachService.AttachmentAppID.VendorAttachmentLookup
                         .AppID = "VND"
 
                 End Select
@@ -446,7 +446,7 @@ Public Class frmUploadFile
                     ' selected, which is why Load fills the dropdowns before calling ImportFile.
                     ' Other application IDs have no size check.
                     Select Case _AppId
-                        Case IAttachService.AttachmentAppID.Requisition
+                        Case IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup
                             Dim holdDoc As String
                             holdDoc = cboDocType.SelectedValue.ToString.Trim
                             If holdDoc = "REQ" Then
@@ -473,7 +473,7 @@ Public Class frmUploadFile
                                     End If
                                 End If
                             End If
-                        Case IAttachService.AttachmentAppID.Vendor
+                        Case IAttachService.AttachmentAppID.VendorAttachmentLookup
                             If UserSecurityManager.USERSEC_ATTFS.VNFileSizeLimited Then
                                 If fs.Length > UserSecurityManager.USERSEC_ATTFS.VNFileSize Then
                                     MsgBox("The file length exceeds the maximum allowed size.", , "Upload Attachment")
@@ -573,20 +573,20 @@ Public Class frmUploadFile
     Private Sub setupFormCaption()
         Try
             Select Case _AppId
-                Case IAttachService.AttachmentAppID.Requisition
+                Case IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " &
                                                   CurrentGLDSYSDistRecordName(_District, _Year), "TELTANOR/OASIS")
-                Case IAttachService.AttachmentAppID.Vendor
+                Case IAttachService.AttachmentAppID.VendorAttachmentLookup
                     ' Vendor captions use the user's year, not the year passed in.
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " &
                                                  CurrentGLDSYSDistRecordName(_District, TELTANORClass.UserYear), "TELTANOR/OASIS")
-                Case IAttachService.AttachmentAppID.Payroll
+                Case IAttachService.AttachmentAppID.FixedAssetsAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " &
                                                  CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
-                Case IAttachService.AttachmentAppID.Personnel
+                Case IAttachService.AttachmentAppID.VehicleAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " &
                                                  CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
-                Case IAttachService.AttachmentAppID.Purchasing
+                Case IAttachService.AttachmentAppID.WorkorderAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " &
                                                   CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
 

@@ -37,7 +37,7 @@ Public Class frmUploadFileChange
 
 
     ''' <summary>
-    ''' pYear is read only when building the caption for ePayroll; the other app IDs ignore it.
+    ''' pYear is read only when building the caption for GLDSYearAPAttachmentLookup; the other app IDs ignore it.
     ''' </summary>
     Public Sub New(ByVal pDistrict As String, ByVal pDocNum As String, ByVal pDocType As String, ByVal pDesc As String, ByVal pYear As String, ByVal pAppID As IAttachService.AttachmentAppID)
 
@@ -334,19 +334,19 @@ Public Class frmUploadFileChange
     End Sub
     Private Sub setupFormCaption()
         Try
-            ' ePayroll names the district for the passed year and eGLDisburse for the user's year.
+            ' GLDSYearAPAttachmentLookup names the district for the passed year and VendorAttachmentLookup for the user's year.
             ' Any other app ID leaves the designer caption. Any lookup failure falls back to "NO
             ' NAME".
             Select Case _AppId
-                Case IAttachService.AttachmentAppID.ePayroll
+                Case IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentGLDSYSDistRecordName(_District, _Year), "TELTANOR/OASIS")
-                Case IAttachService.AttachmentAppID.eGLDisburse
+                Case IAttachService.AttachmentAppID.VendorAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentGLDSYSDistRecordName(_District, TELTANORClass.UserYear), "TELTANOR/OASIS")
-                Case IAttachService.AttachmentAppID.ePurchasing
+                Case IAttachService.AttachmentAppID.FixedAssetsAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
-                Case IAttachService.AttachmentAppID.ePurchases
+                Case IAttachService.AttachmentAppID.VehicleAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
-                Case IAttachService.AttachmentAppID.ePerpay
+                Case IAttachService.AttachmentAppID.WorkorderAttachmentLookup
                     CoreRoutines.SetupFormCaption(Me, "Manage Attachments", _District & " - " & CurrentPerpayDistRecordName(_District), "TELTANOR/OASIS")
                 Case Else
                     Exit Sub

@@ -703,7 +703,7 @@ Public Class frmViewFiles
         If CurrentAppId = IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup Then
             Select Case CurrentDocType
                 Case IAttachService.AttachmentDocType.GLDSYearPaymentMemo
-                    If UserSecurityManager.USERSEC_ATTACH.POViewOnly = True Then
+                    If UserSecurityManager.USERSEC_ATTACH.PMViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
                         mnuURL.Enabled = False
@@ -716,7 +716,7 @@ Public Class frmViewFiles
                     End If
 
                 Case IAttachService.AttachmentDocType.GLDSYearPurchaseOrder
-                    If UserSecurityManager.USERSEC_ATTACH.PMViewOnly = True Then
+                    If UserSecurityManager.USERSEC_ATTACH.POViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
                         mnuURL.Enabled = False

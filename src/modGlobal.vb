@@ -329,7 +329,7 @@ Public Module modGlobal
                 ' Timer * 1000 is milliseconds since midnight (10:00:00 gives 36000000), so
                 ' processes that open a log at different moments of the same day get different
                 ' file names.
-                strFileName = teltanorPath & My.Application.Info.AssemblyName & "LOG" & Format(Now, "yyMMdd") & Trim(Str(CInt(Timer * 1000))) & ".txt"
+                strFileName = teltanorPath & My.Application.Info.AssemblyName & "LOG" & Format(Now, "yyMMdd") & Trim(Str(CInt(DateAndTime.Timer * 1000))) & ".txt"
                 '  Get the next file handle to be used
                 glngLogFile = FreeFile()
                 'If an Error occurred, Clear it and continue...
@@ -339,7 +339,7 @@ Public Module modGlobal
                 ' If the Open failed, retry with a different file
                 If Err.Number <> 0 Then
                     '  Usually happens when two processes both try to start the log file at the same time
-                    strFileName = teltanorPath & My.Application.Info.AssemblyName & "LOG" & Format(Now, "yyMMdd") & Trim(Str(CInt(Timer * 1000))) & ".txt"
+                    strFileName = teltanorPath & My.Application.Info.AssemblyName & "LOG" & Format(Now, "yyMMdd") & Trim(Str(CInt(DateAndTime.Timer * 1000))) & ".txt"
                     glngLogFile = FreeFile()
                     '  If an Error occurred, Clear it and continue...
                     If Err.Number <> 0 Then Err.Clear()
@@ -358,7 +358,7 @@ Public Module modGlobal
             strTempTimer = Space(300)
             log = log + 1
             'The time is taken in milliseconds
-            timer1 = CInt(Timer * 1000)
+            timer1 = CInt(DateAndTime.Timer * 1000)
             'Reinitialize strTempTimer again ....
             strTempTimer = Space(300)
             ' 09/18/2003 Log is exported to a log table and should be readable.

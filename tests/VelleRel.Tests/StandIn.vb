@@ -1,0 +1,89 @@
+Imports System.Reflection
+
+''' <summary>
+''' Starts the attachment service's stand-in (stubs/AttachService) for the test run, with its own
+''' App.config, and stops it when the run ends.
+''' </summary>
+Public Class StandInService
+    Implements IDisposable
+
+    Private ReadOnly _Process As Process
+
+    Public Sub New()
+        Dim testFolder As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Dim configuration As String = testFolder.Parent.Name
+        Dim root As DirectoryInfo = testFolder.Parent.Parent.Parent.Parent.Parent
+        Dim standIn As String = Path.Combine(root.FullName, "stubs", "AttachService", "bin", configuration, "net48", "AttachService.exe")
+        _Process = Process.Start(New ProcessStartInfo("mono", """" & standIn & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim firstLine As String = _Process.StandardOutput.ReadLine()
+        If firstLine Is Nothing OrElse Not firstLine.Contains("listening") Then Throw New InvalidOperationException("The stand-in did not start: " & firstLine)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ServiceProxy.DisconnectService()
+        _Process.Kill()
+        _Process.WaitForExit()
+    End Sub
+
+End Class
+
+<CollectionDefinition("Attachment service")>
+Public Class AttachmentServiceCollection
+    Implements ICollectionFixture(Of StandInService)
+End Class
+
+''' <summary>
+''' The person at the screen: answers each message box with the next reply given (OK when none is
+''' left) and keeps its text, picks the given file in the file picker, and hands each dialog that
+''' opens to the step given for its type.
+''' </summary>
+Public Class Person
+    Implements IDisposable
+
+    Private WithEvents _Timer As New Timer With {.Interval = 50}
+    Private ReadOnly _Replies As Queue(Of DialogResult)
+    Private ReadOnly _Steps As New Dictionary(Of Type, Action(Of Form))
+    Private ReadOnly _Seen As New HashSet(Of Form)
+    Public ReadOnly Messages As New List(Of String)
+    Public Property FileToPick As String
+
+    Public Sub New(ParamArray replies() As DialogResult)
+        _Replies = New Queue(Of DialogResult)(replies)
+        _Timer.Start()
+    End Sub
+
+    Public Sub OnDialog(Of T As Form)(ByVal [step] As Action(Of T))
+        _Steps(GetType(T)) = Sub(dialog) [step](DirectCast(dialog, T))
+    End Sub
+
+    Private Shared Function Field(ByVal owner As Object, ByVal name As String) As Object
+        Return owner.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner)
+    End Function
+
+    Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs) Handles _Timer.Tick
+        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not open.Visible OrElse _Seen.Contains(open) Then Continue For
+            Select Case open.GetType().Name
+                Case "MessageBoxForm"
+                    _Seen.Add(open)
+                    Messages.Add(CStr(Field(open, "msgbox_text")))
+                    open.DialogResult = If(_Replies.Count > 0, _Replies.Dequeue(), DialogResult.OK)
+                Case "DialogForm"
+                    _Seen.Add(open)
+                    Dim picker As Object = Field(open, "owner")
+                    CType(picker.GetType().BaseType.GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(picker), ComboBox).Text = FileToPick
+                    CType(picker.GetType().BaseType.GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(picker), Button).PerformClick()
+                Case Else
+                    If _Steps.ContainsKey(open.GetType()) Then
+                        _Seen.Add(open)
+                        _Steps(open.GetType())(open)
+                    End If
+            End Select
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _Timer.Dispose()
+    End Sub
+
+End Class
