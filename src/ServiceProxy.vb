@@ -94,7 +94,6 @@ Public NotInheritable Class ServiceProxy
         If _Service Is Nothing Then Exit Sub
         Try
             _Service.Disconnect(_AppToken)
-            CType(_Service, ICommunicationObject).Close()
             _Factory.Close()
         Finally
             _Service = Nothing

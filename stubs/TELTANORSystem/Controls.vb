@@ -75,6 +75,17 @@ Namespace TELTANORSystem.GUI.Controls
             End Set
         End Property
 
+        ''' <summary>Every assignment binds anew, so columns find their fields in a list that had none before.</summary>
+        Public Shadows Property DataSource As Object
+            Get
+                Return MyBase.DataSource
+            End Get
+            Set(ByVal value As Object)
+                MyBase.DataSource = Nothing
+                MyBase.DataSource = value
+            End Set
+        End Property
+
         Public Function GetCellValue(ByVal col As Integer, ByVal row As Integer) As Object
             Return Rows(row).Cells(col).Value
         End Function

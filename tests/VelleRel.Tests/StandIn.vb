@@ -20,9 +20,12 @@ Public Class StandInService
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ServiceProxy.DisconnectService()
-        _Process.Kill()
-        _Process.WaitForExit()
+        Try
+            ServiceProxy.DisconnectService()
+        Finally
+            _Process.Kill()
+            _Process.WaitForExit()
+        End Try
     End Sub
 
 End Class
@@ -76,7 +79,9 @@ Public Class Person
                 Case Else
                     If _Steps.ContainsKey(open.GetType()) Then
                         _Seen.Add(open)
-                        _Steps(open.GetType())(open)
+                        Dim dialog As Form = open
+                        ' Posted, so that message boxes the step brings up are answered by later ticks.
+                        dialog.BeginInvoke(New MethodInvoker(Sub() _Steps(dialog.GetType())(dialog)))
                     End If
             End Select
         Next
@@ -87,3 +92,67 @@ Public Class Person
     End Sub
 
 End Class
+
+''' <summary>The program's own ways in, as Entrypoint and the main window join them.</summary>
+Friend Module Screens
+
+    Private _LastKey As Integer = 100000
+
+    ''' <summary>A document key no other test of this run uses.</summary>
+    Friend Function NewKey() As String
+        _LastKey += 1
+        Return _LastKey.ToString()
+    End Function
+
+    ''' <summary>What Entrypoint.Main does before Application.Run, then the main window is shown.</summary>
+    Friend Function OpenMainWindow(ByVal argument As String) As frmViewFiles
+        ServiceProxy.PushGlobalInfoToNetBase()
+        Dim ui As New frmViewFiles
+        GetType(Entrypoint).GetMethod("ProcessCommandArgs", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, New Object() {New String() {argument}})
+        ui.lblAppName.Text = CallingAppName
+        ui.Show()
+        Return ui
+    End Function
+
+    ''' <summary>Attach Reference in the main window, typed in and saved as a person would.</summary>
+    Friend Function AttachReference(ByVal ui As frmViewFiles, ByVal reference As String, ByVal description As String) As List(Of String)
+        Using person As New Person
+            person.OnDialog(Of frmUploadFile)(Sub(dialog)
+                                                  dialog.txtURL.Text = reference
+                                                  dialog.txtDesc.Text = description
+                                                  dialog.mnuSave.PerformClick()
+                                              End Sub)
+            ui.mnuURL.PerformClick()
+            Return person.Messages
+        End Using
+    End Function
+
+    ''' <summary>Attach/Upload File in the main window: the file is picked, then uploaded as described.</summary>
+    Friend Function AttachFile(ByVal ui As frmViewFiles, ByVal fileName As String, ParamArray replies() As DialogResult) As List(Of String)
+        Using person As New Person(replies) With {.FileToPick = fileName}
+            person.OnDialog(Of frmUploadFile)(Sub(dialog)
+                                                  If dialog.mnuSave.Enabled Then dialog.mnuSave.PerformClick() Else dialog.Close()
+                                              End Sub)
+            ui.mnuImport.PerformClick()
+            Return person.Messages
+        End Using
+    End Function
+
+    ''' <summary>A file of these bytes in the temp folder, named as given.</summary>
+    Friend Function TempFile(ByVal name As String, ByVal content() As Byte) As String
+        Dim fileName As String = Path.Combine(Path.GetTempPath(), "vellerel-" & NewKey() & "-" & name)
+        File.WriteAllBytes(fileName, content)
+        Return fileName
+    End Function
+
+    ''' <summary>Every byte value, 0 to 255, then the given count of letters.</summary>
+    Friend Function AllBytes(Optional ByVal letters As Integer = 0) As Byte()
+        Return Enumerable.Range(0, 256).Select(Function(b) CByte(b)).Concat(Enumerable.Repeat(CByte(65), letters)).ToArray()
+    End Function
+
+    ''' <summary>The grid's column of that header for each row.</summary>
+    Friend Function Column(ByVal ui As frmViewFiles, ByVal name As String) As List(Of String)
+        Return ui.grdMain.Rows.Cast(Of DataGridViewRow)().Select(Function(row) Convert.ToString(row.Cells(name).Value)).ToList()
+    End Function
+
+End Module
