@@ -505,8 +505,8 @@ Public Class frmUploadFile
                     fileExt = Mid(holdFileString, I + 1, Len(holdFileString) - I).Trim
                     cboFileType.SelectedValue = fileExt.ToUpper
                     ' get the filename
-                    I = holdFileString.LastIndexOf("\") + 1
-                    ' Same arithmetic with the last backslash: index 7 gives Mid(s, 9, 8) =
+                    I = holdFileString.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1
+                    ' Same arithmetic with the last directory separator (a backslash on Windows): index 7 gives Mid(s, 9, 8) =
                     ' "bill.pdf", so the default description keeps the extension.
                     fileName = Mid(holdFileString, I + 1,
                                    Len(holdFileString) - I).Trim

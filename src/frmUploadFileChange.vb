@@ -239,6 +239,7 @@ Public Class frmUploadFileChange
                     ' Only "REQ" and "PO" match a row in the doc type list.
                     cboDocType.SelectedValue = _DocType
                     _booDirty = False
+                    EnableDisableFields()
                 Catch ex As Exception
 
                 End Try

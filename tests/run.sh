@@ -5,6 +5,7 @@ cd "$(dirname "$0")/.."
 bash setup.sh
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 results=tests/VelleRel.Tests/bin/results.xml
+rm -f "$results"
 status=0
 xvfb-run -a env MONO_IOMAP=all LC_ALL=en_US.ISO-8859-1 \
   mono "$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" \

@@ -64,6 +64,7 @@ Public Class MainWindowTests
             AttachFile(ui, TempFile("scan.pdf", AllBytes()))
             Dim docID As String = Column(ui, "DocID").Single()
             Dim fetched As String = Path.Combine(TempFolder(), docID & ".PDF")
+            File.Delete(fetched)
             Dim reader As New StringWriter
             Dim console As TextWriter = System.Console.Out
             System.Console.SetOut(reader)

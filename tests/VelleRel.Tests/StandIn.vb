@@ -59,36 +59,40 @@ Public Class Person
         _Steps(GetType(T)) = Sub(dialog) [step](DirectCast(dialog, T))
     End Sub
 
-    Private Shared Function Field(ByVal owner As Object, ByVal name As String) As Object
-        Return owner.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner)
+    Private Shared Function Field(ByVal owner As Object, ByVal name As String, Optional ByVal declaringType As Type = Nothing) As Object
+        Return If(declaringType, owner.GetType()).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner)
     End Function
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs) Handles _Timer.Tick
-        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not open.Visible OrElse _Seen.Contains(open) Then Continue For
-            Select Case open.GetType().Name
-                Case "MessageBoxForm"
-                    _Seen.Add(open)
-                    Messages.Add(CStr(Field(open, "msgbox_text")))
-                    open.DialogResult = If(_Replies.Count > 0, _Replies.Dequeue(), DialogResult.OK)
-                Case "DialogForm"
-                    _Seen.Add(open)
-                    Dim picker As Object = Field(open, "owner")
-                    CType(picker.GetType().BaseType.GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(picker), ComboBox).Text = FileToPick
-                    CType(picker.GetType().BaseType.GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(picker), Button).PerformClick()
-                Case Else
-                    If _Steps.ContainsKey(open.GetType()) Then
-                        _Seen.Add(open)
-                        Dim dialog As Form = open
-                        ' Posted, so that message boxes the step brings up are answered by later ticks.
-                        dialog.BeginInvoke(New MethodInvoker(Sub() _Steps(dialog.GetType())(dialog)))
-                    End If
-            End Select
+        Dim waiting As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(open) open.Visible AndAlso Not _Seen.Contains(open)).ToList()
+        ' A message box or file picker comes first: a dialog behind one is still loading or busy.
+        Dim modal As Form = waiting.FirstOrDefault(Function(open) open.GetType().Name = "MessageBoxForm" OrElse open.GetType().Name = "DialogForm")
+        If modal IsNot Nothing Then
+            _Seen.Add(modal)
+            If modal.GetType().Name = "MessageBoxForm" Then
+                Messages.Add(CStr(Field(modal, "msgbox_text")))
+                modal.DialogResult = If(_Replies.Count > 0, _Replies.Dequeue(), DialogResult.OK)
+            Else
+                Dim picker As Object = Field(modal, "owner")
+                CType(Field(picker, "fileNameComboBox", picker.GetType().BaseType), ComboBox).Text = FileToPick
+                CType(Field(picker, "openSaveButton", picker.GetType().BaseType), Button).PerformClick()
+            End If
+            Exit Sub
+        End If
+        For Each dialog As Form In waiting.Where(Function(open) _Steps.ContainsKey(open.GetType()))
+            _Seen.Add(dialog)
+            ' Posted, so that message boxes the step brings up are answered by later ticks.
+            Dim shown As Form = dialog
+            shown.BeginInvoke(New MethodInvoker(Sub() _Steps(shown.GetType())(shown)))
         Next
     End Sub
 
+    ''' <summary>Also disposes the dialogs it met, which the program leaves to the finalizer.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         _Timer.Dispose()
+        For Each seen As Form In _Seen
+            seen.Dispose()
+        Next
     End Sub
 
 End Class
