@@ -39,15 +39,19 @@ Public Class AttachService
         End Get
     End Property
 
-    ''' <summary>The stored attachment with this DocID, or Nothing; call it under the list's lock.</summary>
-    Private Shared Function Find(ByVal docID As String) As Attachment
-        Return Attachments.Find(Function(a) a.DocID = docID)
+    ''' <summary>Makes the change to the stored attachment with this DocID, or answers that there is none.</summary>
+    Private Shared Function Change(Of T As AttachmentRequest)(ByVal request As T, ByVal docID As String, ByVal makeChange As Action(Of Attachment)) As T
+        SyncLock Attachments
+            Dim stored As Attachment = Attachments.Find(Function(a) a.DocID = docID)
+            If stored Is Nothing Then
+                request.HadDBError = True
+                request.DBErrorMessage = "No attachment with DOC ID " & docID & "."
+            Else
+                makeChange(stored)
+            End If
+        End SyncLock
+        Return request
     End Function
-
-    Private Shared Sub UnknownDocID(ByVal request As AttachmentRequest, ByVal docID As String)
-        request.HadDBError = True
-        request.DBErrorMessage = "No attachment with DOC ID " & docID & "."
-    End Sub
 
 #Region " Session and user "
 
@@ -161,65 +165,38 @@ Public Class AttachService
     ''' <summary>The file's text, or the reference of a URL; counts the view.</summary>
     Public Function RetrieveFileCommand(ByVal holdAttachRetrieveFileData As AttachmentsRetrieveFileData) As AttachmentsRetrieveFileData Implements TELTANORAttachService.IAttachService.RetrieveFileCommand
         With holdAttachRetrieveFileData
-            SyncLock Attachments
-                Dim a As Attachment = Find(.DocID)
-                If a Is Nothing Then
-                    UnknownDocID(holdAttachRetrieveFileData, .DocID)
-                Else
-                    .FileAsString = a.Data
-                    .FileType = a.FileType
-                    a.TimesViewed += 1
-                    a.LastUser = Setting("UserName")
-                    a.LastViewed = Now
-                End If
-            End SyncLock
+            Return Change(holdAttachRetrieveFileData, .DocID, Sub(a)
+                                                                  .FileAsString = a.Data
+                                                                  .FileType = a.FileType
+                                                                  a.TimesViewed += 1
+                                                                  a.LastUser = Setting("UserName")
+                                                                  a.LastViewed = Now
+                                                              End Sub)
         End With
-        Return holdAttachRetrieveFileData
     End Function
 
+    ''' <summary>Marks the attachment deleted; PermanentlyDelete removes it and UnDelete clears the mark.</summary>
     Public Function DeleteFileCommand(ByVal holdDeleteFileData As AttachmentsDeleteFileData) As AttachmentsDeleteFileData Implements TELTANORAttachService.IAttachService.DeleteFileCommand
         With holdDeleteFileData
-            SyncLock Attachments
-                Dim a As Attachment = Find(.DocID)
-                If a Is Nothing Then
-                    UnknownDocID(holdDeleteFileData, .DocID)
-                ElseIf .PermanentlyDelete Then
-                    Attachments.Remove(a)
-                Else
-                    a.Deleted = Not .UnDelete
-                End If
-            End SyncLock
+            Return Change(holdDeleteFileData, .DocID, Sub(a)
+                                                          If .PermanentlyDelete Then Attachments.Remove(a) Else a.Deleted = Not .UnDelete
+                                                      End Sub)
         End With
-        Return holdDeleteFileData
     End Function
 
     Public Function UpdateURLCommand(ByVal holdUpdateURLData As AttachmentsUpdateURLData) As AttachmentsUpdateURLData Implements TELTANORAttachService.IAttachService.UpdateURLCommand
         With holdUpdateURLData
-            SyncLock Attachments
-                Dim a As Attachment = Find(.DocID)
-                If a Is Nothing Then
-                    UnknownDocID(holdUpdateURLData, .DocID)
-                Else
-                    a.Data = .Path
-                    a.Description = .Desc
-                End If
-            End SyncLock
+            Return Change(holdUpdateURLData, .DocID, Sub(a)
+                                                         a.Data = .Path
+                                                         a.Description = .Desc
+                                                     End Sub)
         End With
-        Return holdUpdateURLData
     End Function
 
     Public Function UpdateDescCommand(ByVal holdUpdateDescData As AttachmentsUpdateDescData) As AttachmentsUpdateDescData Implements TELTANORAttachService.IAttachService.UpdateDescCommand
         With holdUpdateDescData
-            SyncLock Attachments
-                Dim a As Attachment = Find(.DocID)
-                If a Is Nothing Then
-                    UnknownDocID(holdUpdateDescData, .DocID)
-                Else
-                    a.Description = .Description
-                End If
-            End SyncLock
+            Return Change(holdUpdateDescData, .DocID, Sub(a) a.Description = .Description)
         End With
-        Return holdUpdateDescData
     End Function
 
 #End Region

@@ -153,11 +153,11 @@ Public Class MainWindowTests
     <Fact>
     Public Sub CloseDisconnectsAndSavesTheSettings()
         Dim settings As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "TELTANOR", "settings", "formsettings.txt")
-        File.Delete(settings)
+        Dim before As Date = Date.UtcNow.AddSeconds(-1)
         Dim ui As frmViewFiles = OpenMainWindow(PurchaseOrder(NewKey()))
         ui.mnuClose.PerformClick()
         Assert.True(ui.IsDisposed)
-        Assert.True(File.Exists(settings))
+        Assert.True(File.GetLastWriteTimeUtc(settings) >= before)
     End Sub
 
     <Fact>
