@@ -3,7 +3,7 @@
 # then builds the program, the stand-ins under stubs/ and the tests.
 set -euo pipefail
 cd "$(dirname "$0")"
-if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command -v localedef >/dev/null; then
+if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || [ ! -f /usr/share/i18n/locales/en_US ]; then
   apt-get update
   DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete xvfb xauth locales
 fi

@@ -59,8 +59,6 @@ Namespace TELTANORSystem.Databases.GLDSYS
 
     ''' <summary>A district record of the GLDSYS database.</summary>
     Public Class DISTRICT
-        Public Property Number As String
-        Public Property Name As String
     End Class
 
 End Namespace
