@@ -142,9 +142,10 @@ Friend Module Screens
         End Using
     End Function
 
-    ''' <summary>A file of these bytes in the temp folder, named as given.</summary>
+    ''' <summary>A file of these bytes, named as given, in a folder of the test run's own.</summary>
     Friend Function TempFile(ByVal name As String, ByVal content() As Byte) As String
-        Dim fileName As String = Path.Combine(Path.GetTempPath(), "vellerel-" & NewKey() & "-" & name)
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "files", NewKey())).FullName
+        Dim fileName As String = Path.Combine(folder, name)
         File.WriteAllBytes(fileName, content)
         Return fileName
     End Function
