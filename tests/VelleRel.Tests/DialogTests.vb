@@ -4,17 +4,13 @@ Imports System.Text
 <Collection("Attachment service")>
 Public Class DialogTests
 
-    Private Shared Function PurchaseOrder(ByVal key As String) As String
-        Return "1.2." & key & ".010.24.Purchasing"
-    End Function
-
     ''' <summary>View Attachment on the first row; the bytes that land in the user's temp folder.</summary>
     Private Shared Function Fetched(ByVal ui As frmViewFiles) As Byte()
         Using person As New Person
             ui.mnuDisplayFile.PerformClick()
         End Using
         Dim row As DataGridViewRow = ui.grdMain.Rows(0)
-        Dim fileName As String = Path.Combine(TELTANORSystem.TELTANORNetBase.TELTANORGlobal.TELTANORPathDataQCCUser, "temp", row.Cells("DocID").Value & "." & row.Cells("FileType").Value)
+        Dim fileName As String = Path.Combine(TempFolder(), row.Cells("DocID").Value & "." & row.Cells("FileType").Value)
         Return File.ReadAllBytes(fileName)
     End Function
 

@@ -1,16 +1,6 @@
-Imports TELTANORSystem.TELTANORNetBase
-
 ''' <summary>The main window's commands, started as Entrypoint starts it, against the stand-in.</summary>
 <Collection("Attachment service")>
 Public Class MainWindowTests
-
-    Private Shared Function PurchaseOrder(ByVal key As String) As String
-        Return "1.2." & key & ".010.24.Purchasing"
-    End Function
-
-    Private Shared Function TempFolder() As String
-        Return Path.Combine(TELTANORGlobal.TELTANORPathDataQCCUser, "temp")
-    End Function
 
     <Fact>
     Public Sub StartListsTheDocumentsAttachments()

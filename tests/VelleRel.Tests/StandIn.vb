@@ -108,6 +108,16 @@ Friend Module Screens
         Return _LastKey.ToString()
     End Function
 
+    ''' <summary>The start argument of a purchase order of district 010 with this key.</summary>
+    Friend Function PurchaseOrder(ByVal key As String) As String
+        Return "1.2." & key & ".010.24.Purchasing"
+    End Function
+
+    ''' <summary>The temp subfolder of the user's data folder, where View Attachment fetches to.</summary>
+    Friend Function TempFolder() As String
+        Return Path.Combine(TELTANORSystem.TELTANORNetBase.TELTANORGlobal.TELTANORPathDataQCCUser, "temp")
+    End Function
+
     ''' <summary>What Entrypoint.Main does before Application.Run, then the main window is shown.</summary>
     Friend Function OpenMainWindow(ByVal argument As String) As frmViewFiles
         ServiceProxy.PushGlobalInfoToNetBase()
