@@ -129,7 +129,7 @@ Friend Module Screens
     End Function
 
     ''' <summary>Attach Reference in the main window, typed in and saved as a person would.</summary>
-    Friend Function AttachReference(ByVal ui As frmViewFiles, ByVal reference As String, ByVal description As String) As List(Of String)
+    Friend Sub AttachReference(ByVal ui As frmViewFiles, ByVal reference As String, ByVal description As String)
         Using person As New Person
             person.OnDialog(Of frmUploadFile)(Sub(dialog)
                                                   dialog.txtURL.Text = reference
@@ -137,13 +137,12 @@ Friend Module Screens
                                                   dialog.mnuSave.PerformClick()
                                               End Sub)
             ui.mnuURL.PerformClick()
-            Return person.Messages
         End Using
-    End Function
+    End Sub
 
     ''' <summary>Attach/Upload File in the main window: the file is picked, then uploaded as described.</summary>
-    Friend Function AttachFile(ByVal ui As frmViewFiles, ByVal fileName As String, ParamArray replies() As DialogResult) As List(Of String)
-        Using person As New Person(replies) With {.FileToPick = fileName}
+    Friend Function AttachFile(ByVal ui As frmViewFiles, ByVal fileName As String) As List(Of String)
+        Using person As New Person With {.FileToPick = fileName}
             person.OnDialog(Of frmUploadFile)(Sub(dialog)
                                                   If dialog.mnuSave.Enabled Then dialog.mnuSave.PerformClick() Else dialog.Close()
                                               End Sub)
