@@ -100,11 +100,14 @@ Namespace TELTANORSystem.TELTANORNetBase
 
     Public Class TELTANORFormPrinter
 
-        ''' <summary>No printer here: the form's image is saved as a PNG in a print folder.</summary>
+        ''' <summary>No printer here: the form as it shows on the screen is saved as a PNG in a print folder.</summary>
         Public Shared Function PrintForm(ByVal theForm As Form, ByVal landscape As Boolean, ByVal fitToPage As Boolean) As String
             Dim fileName As String = Path.Combine(LocalFolder("print"), theForm.Name & "-" & Now.ToString("yyyyMMdd-HHmmss-fff") & ".png")
-            Using image As New Bitmap(theForm.Width, theForm.Height)
-                theForm.DrawToBitmap(image, New Rectangle(0, 0, theForm.Width, theForm.Height))
+            ' Mono's DrawToBitmap paints only the form's own background, so the screen is copied once all is painted.
+            theForm.Refresh()
+            Application.DoEvents()
+            Using image As New Bitmap(theForm.Width, theForm.Height), canvas As Graphics = Graphics.FromImage(image)
+                canvas.CopyFromScreen(theForm.Location, Point.Empty, theForm.Size)
                 image.Save(fileName, Imaging.ImageFormat.Png)
             End Using
             Return fileName

@@ -131,13 +131,25 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub PrintSavesTheFormsImage()
+    Public Sub PrintSavesTheFormsImageAsItShows()
         Dim printFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "TELTANOR", "print")
         Dim before As Integer = If(Directory.Exists(printFolder), Directory.GetFiles(printFolder, "frmViewFiles-*.png").Length, 0)
         Using ui As frmViewFiles = OpenMainWindow(PurchaseOrder(NewKey()))
+            AttachReference(ui, "https://example.org/printed", "Printed quote")
             ui.mnuPrint.PerformClick()
         End Using
-        Assert.Equal(before + 1, Directory.GetFiles(printFolder, "frmViewFiles-*.png").Length)
+        Dim printed() As String = Directory.GetFiles(printFolder, "frmViewFiles-*.png")
+        Assert.Equal(before + 1, printed.Length)
+        ' A blank page has the form's background colour alone; the commands, label and rows bring many.
+        Using image As New Bitmap(printed.Max())
+            Dim colours As New HashSet(Of Integer)
+            For y As Integer = 0 To image.Height - 1 Step 2
+                For x As Integer = 0 To image.Width - 1 Step 2
+                    colours.Add(image.GetPixel(x, y).ToArgb())
+                Next
+            Next
+            Assert.True(colours.Count > 50, colours.Count & " colours")
+        End Using
     End Sub
 
     <Fact>
