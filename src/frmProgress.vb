@@ -139,11 +139,11 @@ Public Class frmProgress
     ''' <remarks></remarks>
     Public Shared Sub UpdateStatusPercent(ByVal Percent As Integer)
         Try
-            With frm
+            If frm Is Nothing OrElse frm.IsDisposed Then
+                frm = New frmProgress
+            End If
 
-                If frm Is Nothing OrElse frm.IsDisposed Then
-                    frm = New frmProgress
-                End If
+            With frm
 
                 '   Call this function on the UI thread if InvokeRequired
                 If .ProgressBar1.InvokeRequired Then

@@ -20,6 +20,10 @@ Public Class BuildTests
         Assert.Equal("40%", shown.Percent.Text)
         frmProgress.CloseForm()
         Assert.Empty(Application.OpenForms.OfType(Of frmProgress)())
+        ' After a close the next update goes to the window it shows again.
+        frmProgress.UpdateStatusPercent(60)
+        Assert.Equal(60, Application.OpenForms.OfType(Of frmProgress)().Single().ProgressBar1.Value)
+        frmProgress.CloseForm()
     End Sub
 
 End Class
