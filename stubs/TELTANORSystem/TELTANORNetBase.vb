@@ -106,8 +106,10 @@ Namespace TELTANORSystem.TELTANORNetBase
             ' Mono's DrawToBitmap paints only the form's own background, so the screen is copied once all is painted.
             theForm.Refresh()
             Application.DoEvents()
+            ' Only the part of the form that lies on the screen can be copied.
+            Dim shown As Rectangle = Rectangle.Intersect(theForm.Bounds, Screen.FromControl(theForm).Bounds)
             Using image As New Bitmap(theForm.Width, theForm.Height), canvas As Graphics = Graphics.FromImage(image)
-                canvas.CopyFromScreen(theForm.Location, Point.Empty, theForm.Size)
+                canvas.CopyFromScreen(shown.Location, New Point(shown.X - theForm.Left, shown.Y - theForm.Top), shown.Size)
                 image.Save(fileName, Imaging.ImageFormat.Png)
             End Using
             Return fileName
