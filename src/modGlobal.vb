@@ -382,7 +382,7 @@ Public Module modGlobal
     ''' </summary>
     Public Function ByteArrayToString(ByVal byteArray() As Byte) As String
         Try
-            Dim strLength As Integer = byteArray.Length
+            Dim strLength As Integer = If(byteArray Is Nothing, 0, byteArray.Length)
 
             If (byteArray Is Nothing) Then Return New String(CChar(Space(1)), strLength)
 

@@ -85,6 +85,9 @@ Public Class DialogTests
     Public Sub ByteArrayToStringKeepsBytesAbove127()
         Dim bytes() As Byte = {65, 128, 150, 233, 255}
         Assert.Equal(bytes, Encoding.Default.GetBytes(ByteArrayToString(bytes)))
+        Using person As New Person
+            Assert.Equal("", ByteArrayToString(Nothing))
+        End Using
     End Sub
 
     <Fact>
