@@ -192,9 +192,8 @@ Public Module modGlobal
 
         For Buffer As Integer = LBound(RecordBuffers) To UBound(RecordBuffers)
             Dim iPos As Integer = 1
-            ' Length / RecordLen is a Double converted with banker's rounding, not truncated.
-            ' 250/100 gives 2 records, while 350/100 gives 4, the last only 50 characters long.
-            Dim iMax As Integer = RecordBuffers(Buffer).Length / RecordLen
+            ' Integer division drops a trailing partial record: 250/100 and 350/100 give 2 and 3.
+            Dim iMax As Integer = RecordBuffers(Buffer).Length \ RecordLen
             For Occurances As Integer = 0 To iMax - 1
                 If RecordBuffers(Buffer).Substring(iPos - 1, 1) <> Space(1) Then
                     NumRecords += 1
