@@ -368,7 +368,7 @@ Public Class frmUploadFile
                         .AppID = "VND"
 
                 End Select
-                .DocumentType = cboDocType.SelectedValue.ToString
+                .DocumentType = Convert.ToString(cboDocType.SelectedValue)
                 .Key = _Key
                 .Description = txtDesc.Text
                 .FileType = cboFileType.SelectedValue.ToString
@@ -448,7 +448,7 @@ Public Class frmUploadFile
                     Select Case _AppId
                         Case IAttachService.AttachmentAppID.GLDSYearAPAttachmentLookup
                             Dim holdDoc As String
-                            holdDoc = cboDocType.SelectedValue.ToString.Trim
+                            holdDoc = Convert.ToString(cboDocType.SelectedValue).Trim
                             If holdDoc = "REQ" Then
                                 If UserSecurityManager.USERSEC_ATTFS.RQFileSizeLimited Then
                                     If fs.Length > UserSecurityManager.USERSEC_ATTFS.RQFileSize Then

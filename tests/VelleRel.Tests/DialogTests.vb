@@ -111,6 +111,11 @@ Public Class DialogTests
             Assert.Equal({"URL"}, Column(ui, "FileType"))
             Assert.Equal({"Contract"}, Column(ui, "Description"))
         End Using
+        ' Payroll has no document types to pick from.
+        Using ui As frmViewFiles = OpenMainWindow("3.0." & NewKey() & ".010.24.Payroll")
+            AttachReference(ui, "https://example.org/payslip", "Payslip")
+            Assert.Equal({"Payslip"}, Column(ui, "Description"))
+        End Using
     End Sub
 
     <Fact>
