@@ -135,6 +135,8 @@ Friend Module Screens
                                                   dialog.txtURL.Text = reference
                                                   dialog.txtDesc.Text = description
                                                   dialog.mnuSave.PerformClick()
+                                                  ' A save that fails leaves the dialog open; closing it lets the test go on.
+                                                  If dialog.Visible Then dialog.Close()
                                               End Sub)
             ui.mnuURL.PerformClick()
         End Using
