@@ -186,7 +186,7 @@ Public Class frmUploadChgDesc
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Change Description")
 
         Finally
             ' Re-enables the form even when the call throws, since the exception is not rethrown.

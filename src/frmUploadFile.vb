@@ -698,8 +698,9 @@ Public Class frmUploadFile
             MsgBox("Attachment was added. DOC ID: " & _holdUploadFileData.FileNumber, , "Upload Attachment")
             
         Catch ex As Exception
-            ' On an exception SaveData shows whatever DBErrorMessage the current data object
-            ' holds, and its Finally re-enables the form.
+            ' SaveData shows the exception's message as the DBErrorMessage, and its Finally
+            ' re-enables the form.
+            _holdUploadFileData.DBErrorMessage = ex.Message
             Return False
         End Try
         Return True

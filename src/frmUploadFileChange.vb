@@ -228,8 +228,8 @@ Public Class frmUploadFileChange
                 .DocID = _DocNum
                 .ShowProgress = False
             End With
-            ' On a service error, the status strip already shows the message and the fields stay
-            ' blank.
+            ' On a service error, or when the call throws, the status strip shows the message and the
+            ' fields stay blank.
             If RetrieveFile(False) Then
                 Try
                     ' Assigning these fires TextChanged, which sets _booDirty; the flag is reset
@@ -245,7 +245,7 @@ Public Class frmUploadFileChange
                 End Try
             End If
         Catch ex As Exception
-
+            DisplayStatus(ex.Message)
         End Try
     End Sub
 
@@ -270,7 +270,7 @@ Public Class frmUploadFileChange
                 End If
 
                 ' Disabling the form during the service call blocks a second save; the Finally
-                ' block enables it again on every path, including the early returns and swallowed
+                ' block enables it again on every path, including the early returns and
                 ' exceptions.
                 Me.Enabled = False
 
@@ -296,6 +296,7 @@ Public Class frmUploadFileChange
                     Me.Enabled = True
                 End If
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Change Attachment")
                 Return
             End Try
         Finally

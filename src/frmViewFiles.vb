@@ -1107,7 +1107,7 @@ Public Class frmViewFiles
             End If
 
         Catch ex As Exception
-
+            DisplayStatus(ex.Message)
         End Try
 
     End Sub

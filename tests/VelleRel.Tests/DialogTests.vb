@@ -133,10 +133,12 @@ Public Class DialogTests
                                                             dialog.txtURL.Text = ""
                                                             dialog.mnuSave.PerformClick()
                                                             dialog.txtURL.Text = "https://example.org/v2"
+                                                            WhileServiceIsCut(Sub() dialog.mnuSave.PerformClick())
                                                             dialog.mnuSave.PerformClick()
                                                         End Sub)
                 ui.mnuChangeURL.PerformClick()
-                Assert.Equal({"A description must be entered.", "A reference must be entered."}, person.Messages)
+                Assert.Equal({"A description must be entered.", "A reference must be entered."}, person.Messages.Take(2))
+                Assert.Equal(3, person.Messages.Count)
             End Using
             Assert.Equal("https://example.org/v1|Version 1", loaded)
             Assert.False(enabledLoaded)
@@ -158,10 +160,12 @@ Public Class DialogTests
                                                          dialog.txtDesc.Text = "  "
                                                          dialog.mnuSave.PerformClick()
                                                          dialog.txtDesc.Text = "New words"
+                                                         WhileServiceIsCut(Sub() dialog.mnuSave.PerformClick())
                                                          dialog.mnuSave.PerformClick()
                                                      End Sub)
                 ui.mnuChangeDesc.PerformClick()
-                Assert.Equal({"A description must be entered."}, person.Messages)
+                Assert.Equal("A description must be entered.", person.Messages.First())
+                Assert.Equal(2, person.Messages.Count)
             End Using
             Assert.Equal("Old words", shown)
             Assert.Equal({"New words"}, Column(ui, "Description"))

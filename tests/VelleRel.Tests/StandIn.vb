@@ -128,6 +128,17 @@ Friend Module Screens
         Return ui
     End Function
 
+    ''' <summary>Runs the steps with the program's channel to the service cut, as when the network drops; the next call after them connects again.</summary>
+    Friend Sub WhileServiceIsCut(ByVal steps As Action)
+        Dim channel As FieldInfo = GetType(ServiceProxy).GetField("_Service", BindingFlags.NonPublic Or BindingFlags.Static)
+        CType(channel.GetValue(Nothing), ServiceModel.ICommunicationObject).Abort()
+        Try
+            steps()
+        Finally
+            channel.SetValue(Nothing, Nothing)
+        End Try
+    End Sub
+
     ''' <summary>Attach Reference in the main window, typed in and saved as a person would.</summary>
     Friend Sub AttachReference(ByVal ui As frmViewFiles, ByVal reference As String, ByVal description As String)
         Using person As New Person
