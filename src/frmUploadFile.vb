@@ -516,6 +516,9 @@ Public Class frmUploadFile
             End With
 
         Catch ex As Exception
+            MsgBox(ex.Message, , "Upload Attachment")
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
         EnableDisableFields()
     End Sub
