@@ -381,9 +381,7 @@ Public Module modGlobal
     ''' </summary>
     Public Function ByteArrayToString(ByVal byteArray() As Byte) As String
         Try
-            Dim strLength As Integer = If(byteArray Is Nothing, 0, byteArray.Length)
-
-            If (byteArray Is Nothing) Then Return New String(CChar(Space(1)), strLength)
+            If (byteArray Is Nothing) Then Return ""
 
             ' Get a string builder buffer
             ' [Bug Fix 2007092400020] Adjusted var name for clarity.
