@@ -116,13 +116,11 @@ Public Class Entrypoint
         AddHandler Application.ThreadException, AddressOf TELTANORThreadExceptionHandler
         '   *********************************************************
 
-        Dim str As String
-
         '   Setup the TELTANORNetBase
         Call ServiceProxy.PushGlobalInfoToNetBase()
         '   Do we show the hidden stuff?
-        str = ServiceProxy.GetTELTANORPathDataQCCUser()
-        str = ServiceProxy.GetUsersec("ATTCHRQ")
+        Call ServiceProxy.GetTELTANORPathDataQCCUser()
+        Call ServiceProxy.GetUsersec("ATTCHRQ")
         '   *****************************************************
 
         '   Load the form

@@ -71,8 +71,6 @@ Public Class FrmAttachmentsDisplay
 
     Private Sub ApplyToAllControls()
         Me.SuspendLayout()
-        Dim _isValid As Boolean = True
-
         Dim size As New System.Drawing.Size(9999, 300)
         Me.ClarificationToolTips.MaximumSize = size
         Me.ClarificationToolTips.Font = New Font("Microsoft Sans Serif", 9, FontStyle.Bold)

@@ -311,8 +311,6 @@ Public Class frmViewFiles
         Dim strFilePath As String
         Dim strFileName As String
 
-        Dim intRetVal As Integer
-
 
         'if URL just display in browser
         Dim DESCRIPTION As String
@@ -365,7 +363,7 @@ Public Class frmViewFiles
                         pdfReader.MaximizeWindow = True
                         pdfReader.ShowPDFFile(gDocID & "." & gFileType, TELTANORGlobal.TELTANORPathDataQCCUser & "\temp\", __UseQSSPDFReader)
                     Else
-                        intRetVal = ShellExecuteA(Me.Handle, "open", strFileName, "", "", 1) ' SW_SHOWNORMAL = 1
+                        ShellExecuteA(Me.Handle, "open", strFileName, "", "", 1) ' SW_SHOWNORMAL = 1
                     End If
 
                     Exit Sub
@@ -401,7 +399,6 @@ Public Class frmViewFiles
             'now load that file
             Try
                 If blnWrite = True Then
-                    Dim RetVal As Integer
                     '06/13/2011 if pdf use the pdf reader
                     strFileName = grdMain.GetCellValue(5, rowIdx).ToString
                     If strFileName.ToUpper.Trim = "PDF" Then
@@ -412,7 +409,7 @@ Public Class frmViewFiles
                         pdfReader.MaximizeWindow = True
                         pdfReader.ShowPDFFile(_holdRetrieveFileData.GetFileName, TELTANORGlobal.TELTANORPathDataQCCUser & "\temp\", __UseQSSPDFReader)
                     Else
-                        RetVal = ShellExecuteA(Me.Handle, "open", strFilePath, "", "", 1) ' SW_SHOWNORMAL = 1
+                        ShellExecuteA(Me.Handle, "open", strFilePath, "", "", 1) ' SW_SHOWNORMAL = 1
                     End If
                 End If
             Catch ex As Exception

@@ -87,7 +87,7 @@ Public Module modGlobal
             'File logging 
             Dim logPath As String = GetLogPath()
             If Not Directory.Exists(logPath) Then
-                Dim dirInfo As DirectoryInfo = Directory.CreateDirectory(logPath)
+                Directory.CreateDirectory(logPath)
             End If
 
             logPath &= logFileName
@@ -198,7 +198,6 @@ Public Module modGlobal
                 If RecordBuffers(Buffer).Substring(iPos - 1, 1) <> Space(1) Then
                     NumRecords += 1
                     ReDim Preserve SplitBuffers(NumRecords - 1)
-                    Dim d As String = Mid(RecordBuffers(Buffer), iPos, RecordLen)
                     SplitBuffers(NumRecords - 1) = Mid(RecordBuffers(Buffer), iPos, RecordLen)
                 End If
                 iPos += RecordLen
