@@ -281,7 +281,6 @@ Public Module modGlobal
     Friend glngLogFile As Integer
     Friend glngloggingLevel As Integer
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
-#Disable Warning BC42105 ' Function doesn't return a value on all code paths
 
     ''' <summary>
     ''' Very useful log routine
@@ -404,7 +403,6 @@ Public Module modGlobal
 
     End Function
 
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
 #End Region
 
