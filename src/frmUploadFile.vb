@@ -162,7 +162,7 @@ Public Class frmUploadFile
 #Region "Private Functions"
 
     Private Sub txtURL_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtURL.TextChanged
-        _holdFileString = txtURL.Text.ToString
+        _holdFileString = txtURL.Text
         EnableDisableFields()
     End Sub
 

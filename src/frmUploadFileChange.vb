@@ -279,8 +279,8 @@ Public Class frmUploadFileChange
                     ' Only the document ID, description and path are sent. District and doc type
                     ' are not part of the update.
                     .DocID = _DocNum
-                    .Desc = txtDesc.Text.ToString
-                    .Path = txtURL.Text.ToString
+                    .Desc = txtDesc.Text
+                    .Path = txtURL.Text
                 End With
 
                 If UpdateURL() Then

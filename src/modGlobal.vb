@@ -395,9 +395,9 @@ Public Module modGlobal
             Return builder.ToString
 
         Catch ex As Exception
-            MsgBox("Error in ByteArrayToString.  Class>BDEVOL and structure>D_ACCOUNT." & "  message>" & ex.Message.ToString & "<stacktrace>" & ex.StackTrace.ToString)
+            MsgBox("Error in ByteArrayToString.  Class>BDEVOL and structure>D_ACCOUNT." & "  message>" & ex.Message & "<stacktrace>" & ex.StackTrace)
             ' 05/13/2009 [Bug Fix 2008030600060] Added throw to propagate the error out of this function.
-            Throw New ApplicationException("Error in ByteArrayToString.  Class>BDEVOL and structure>D_ACCOUNT." & "  message>" & ex.Message.ToString & "<stacktrace>" & ex.StackTrace.ToString)
+            Throw New ApplicationException("Error in ByteArrayToString.  Class>BDEVOL and structure>D_ACCOUNT." & "  message>" & ex.Message & "<stacktrace>" & ex.StackTrace)
         End Try
 
 
