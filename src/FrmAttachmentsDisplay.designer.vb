@@ -23,7 +23,7 @@ Partial Class FrmAttachmentsDisplay
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmAttachmentsDisplay))
         Me.TeltanorStatusStrip = New System.Windows.Forms.StatusStrip()
         Me.TeltanorStatusStripMessageLabel = New System.Windows.Forms.ToolStripStatusLabel()
-        Me.PoRequestNumberEnterass = New System.Windows.Forms.Panel()
+        Me.FormCaptionPanel = New System.Windows.Forms.Panel()
         Me.lblFormCaption = New System.Windows.Forms.Label()
         Me.TeltanorCmdPrint = New QSSNETControls.TELTANORCommandButton()
         Me.CmdHelp = New QSSNETControls.TELTANORCommandButton()
@@ -36,7 +36,7 @@ Partial Class FrmAttachmentsDisplay
         Me.DeleteAttachmentCommandButton = New QSSNETControls.TELTANORCommandButton()
         Me.ClarificationToolTips = New QSSNETControls.TELTANORToolTipMO()
         Me.TeltanorStatusStrip.SuspendLayout()
-        Me.PoRequestNumberEnterass.SuspendLayout()
+        Me.FormCaptionPanel.SuspendLayout()
         Me.AttachmentsTabControl.SuspendLayout()
         Me.ReqAttachmentsTabPage.SuspendLayout()
         Me.PoAttachmentsTabPage.SuspendLayout()
@@ -58,15 +58,15 @@ Partial Class FrmAttachmentsDisplay
         Me.TeltanorStatusStripMessageLabel.Size = New System.Drawing.Size(0, 17)
         Me.TeltanorStatusStripMessageLabel.ToolTipText = "Status"
         '
-        'PoRequestNumberEnterass
+        'FormCaptionPanel
         '
-        Me.PoRequestNumberEnterass.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.PoRequestNumberEnterass.Controls.Add(Me.lblFormCaption)
-        Me.PoRequestNumberEnterass.Dock = System.Windows.Forms.DockStyle.Top
-        Me.PoRequestNumberEnterass.Location = New System.Drawing.Point(0, 0)
-        Me.PoRequestNumberEnterass.Name = "PoRequestNumberEnterass"
-        Me.PoRequestNumberEnterass.Size = New System.Drawing.Size(1064, 25)
-        Me.PoRequestNumberEnterass.TabIndex = 1
+        Me.FormCaptionPanel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.FormCaptionPanel.Controls.Add(Me.lblFormCaption)
+        Me.FormCaptionPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.FormCaptionPanel.Location = New System.Drawing.Point(0, 0)
+        Me.FormCaptionPanel.Name = "FormCaptionPanel"
+        Me.FormCaptionPanel.Size = New System.Drawing.Size(1064, 25)
+        Me.FormCaptionPanel.TabIndex = 1
         '
         'lblFormCaption
         '
@@ -193,14 +193,14 @@ Partial Class FrmAttachmentsDisplay
         Me.Controls.Add(Me.CmdHelp)
         Me.Controls.Add(Me.TeltanorCmdPrint)
         Me.Controls.Add(Me.TeltanorStatusStrip)
-        Me.Controls.Add(Me.PoRequestNumberEnterass)
+        Me.Controls.Add(Me.FormCaptionPanel)
         Me.Name = "FrmAttachmentsDisplay"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Tag = "Attachments_Enter"
         Me.Text = "Attachments"
         Me.TeltanorStatusStrip.ResumeLayout(False)
         Me.TeltanorStatusStrip.PerformLayout()
-        Me.PoRequestNumberEnterass.ResumeLayout(False)
+        Me.FormCaptionPanel.ResumeLayout(False)
         Me.AttachmentsTabControl.ResumeLayout(False)
         Me.ReqAttachmentsTabPage.ResumeLayout(False)
         Me.PoAttachmentsTabPage.ResumeLayout(False)
@@ -210,7 +210,7 @@ Partial Class FrmAttachmentsDisplay
     End Sub
     Public WithEvents TeltanorStatusStrip As System.Windows.Forms.StatusStrip
     Public WithEvents TeltanorStatusStripMessageLabel As System.Windows.Forms.ToolStripStatusLabel
-    Public WithEvents PoRequestNumberEnterass As System.Windows.Forms.Panel
+    Public WithEvents FormCaptionPanel As System.Windows.Forms.Panel
     Public WithEvents lblFormCaption As System.Windows.Forms.Label
     Public WithEvents TeltanorCmdPrint As QSSNETControls.TELTANORCommandButton
     Public WithEvents CmdHelp As QSSNETControls.TELTANORCommandButton
