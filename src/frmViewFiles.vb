@@ -283,7 +283,7 @@ Public Class frmViewFiles
     End Sub
 
     Private Sub grdMain_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdMain.CurrentCellChanged
-
+        If _InitialLoad = False Then EnableDisableFields()
     End Sub
 
 #End Region

@@ -179,10 +179,12 @@ Public Class MainWindowTests
             Assert.True(ui.mnuDelete.Enabled)
             Assert.True(ui.mnuChangeDesc.Enabled)
             Assert.False(ui.mnuChangeURL.Enabled)
-        End Using
-        Using ui As frmViewFiles = OpenMainWindow(PurchaseOrder(NewKey()))
             AttachReference(ui, "https://example.org/ref", "Reference")
-            Assert.True(ui.mnuChangeURL.Enabled)
+            ' Moving between the file row and the reference row turns Change Reference on and off with no refresh.
+            For Each row As Integer In {0, 1, 0}
+                ui.grdMain.CurrentCell = ui.grdMain.Rows(row).Cells(1)
+                Assert.Equal(Column(ui, "FileType")(row) = "URL", ui.mnuChangeURL.Enabled)
+            Next
         End Using
     End Sub
 
